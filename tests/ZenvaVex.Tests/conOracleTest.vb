@@ -24,7 +24,7 @@ Public Class conOracleTest
     <Fact>
     Public Sub Connect_TrueOnlyWithTheRightPassword()
         Assert.True(m_conOracle.gfnc_blnConnect())
-        Assert.True(New conOracle("scott/tiger@orcl".ToUpper).gfnc_blnConnect())
+        Assert.True(New conOracle("SCOTT/TIGER@ORCL").gfnc_blnConnect())
         Assert.False(New conOracle("ORCL", "SCOTT", "WRONG").gfnc_blnConnect())
     End Sub
 
