@@ -12,8 +12,10 @@ Public Class OracleConnection
         Dim objPg As New NpgsqlConnectionStringBuilder()
         objPg.Host = "localhost"
         objPg.Port = CInt(If(Environment.GetEnvironmentVariable("PGPORT"), "5432"))
-        objPg.Database = CStr(objOra("Data Source")).ToLower
-        If objPg.Database = "" Then objPg.Database = Environment.GetEnvironmentVariable("ORACLE_SID")
+        Dim objDBN As Object = ""
+        objOra.TryGetValue("Data Source", objDBN)     '   空の値は項目ごと落ちる
+        If objDBN = "" Then objDBN = Environment.GetEnvironmentVariable("ORACLE_SID") & ""
+        objPg.Database = CStr(objDBN).ToLower
         objPg.Username = CStr(objOra("User ID")).ToLower
         objPg.Password = CStr(objOra("Password"))
         objPg.Pooling = CBool(objOra("Pooling"))
@@ -54,7 +56,6 @@ End Class
 Public Class OracleCommand
     Friend m_objCmd As NpgsqlCommand
     Private m_objCon As OracleConnection
-    Private m_objTra As OracleTransaction
 
     Public Sub New(ByVal strSQL As String, ByVal objCon As OracleConnection)
         m_objCmd = New NpgsqlCommand(strSQL, objCon.m_objCon)
@@ -76,12 +77,8 @@ Public Class OracleCommand
         End Get
     End Property
 
-    Public Property Transaction() As OracleTransaction
-        Get
-            Return m_objTra
-        End Get
+    Public WriteOnly Property Transaction() As OracleTransaction
         Set(ByVal value As OracleTransaction)
-            m_objTra = value
             m_objCmd.Transaction = value.m_objTra
         End Set
     End Property
