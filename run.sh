@@ -11,7 +11,11 @@ dpkg -s $pkgs >/dev/null 2>&1 || { apt-get update -q && DEBIAN_FRONTEND=noninter
 bash stubs/oracle-db.sh
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
-  [ -e /tmp/.X11-unix/X99 ] || { Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 2; }
+  if ! grep -qs Xvfb "/proc/$(tr -d ' ' </tmp/.X99-lock 2>/dev/null)/comm"; then   # 前のマシンの古いロックは消す
+    rm -f /tmp/.X99-lock /tmp/.X11-unix/X99
+    Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &
+    for i in $(seq 20); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.5; done
+  fi
 fi
 export MONO_IOMAP=all
 case "${1:-}" in

@@ -12,6 +12,7 @@ if ! "$bin/pg_isready" -q -h localhost -p "$port"; then
     mkdir -p "$data" && chown postgres "$data"
     runuser -u postgres -- "$bin/initdb" -D "$data" -A peer --auth-host=scram-sha-256 >/dev/null
   fi
+  rm -f "$data/postmaster.pid"   # 応答しないサーバーの古い PID ファイル
   runuser -u postgres -- "$bin/pg_ctl" -D "$data" -l "$data/server.log" -o "-p $port -k $sock" -w start >/dev/null
 fi
 sql() { PGOPTIONS="-c client_min_messages=warning" runuser -u postgres -- psql -h "$sock" -p "$port" -X -q -v ON_ERROR_STOP=1 "$@"; }
