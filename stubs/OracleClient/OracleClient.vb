@@ -62,10 +62,7 @@ Public Class OracleCommand
         m_objCon = objCon
     End Sub
 
-    Public Property CommandText() As String
-        Get
-            Return m_objCmd.CommandText
-        End Get
+    Public WriteOnly Property CommandText() As String
         Set(ByVal value As String)
             m_objCmd.CommandText = value
         End Set
