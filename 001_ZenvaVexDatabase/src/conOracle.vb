@@ -200,6 +200,7 @@ Public Class conOracle
 
                 Catch exTra As Exception
                     msub_ShowMessage(exTra)
+                    m_objCon.Close()
                 End Try
 
             Catch exCon As Exception
@@ -249,19 +250,22 @@ Public Class conOracle
     ) As Boolean
 
         '   コミットフラグが立っていたらコミット、降りていたらロールバック
-        If blnSuccess Then
-            ' This method has no Try, so an error from Commit, Rollback or Close reaches the
-            ' caller instead of msub_ShowMessage.
-            m_objTra.Commit()
-            gfnc_blnEndTransaction = True
-        Else
-            ' The result stays False after a rollback, even when the rollback succeeds.
-            m_objTra.Rollback()
-        End If
+        Try
+            If blnSuccess Then
+                ' An error from Commit, Rollback or Close reaches the caller instead of
+                ' msub_ShowMessage; Finally closes the connection first.
+                m_objTra.Commit()
+                gfnc_blnEndTransaction = True
+            Else
+                ' The result stays False after a rollback, even when the rollback succeeds.
+                m_objTra.Rollback()
+            End If
 
-        '   コネクション開放
-        m_objCmd.Connection.Close()
-        m_objCon.Close()
+        Finally
+            '   コネクション開放
+            m_objCmd.Connection.Close()
+            m_objCon.Close()
+        End Try
 
     End Function 'トランザクション終了
 
