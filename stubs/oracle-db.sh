@@ -8,12 +8,17 @@ bin=$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -n 1)
 sock=/var/run/postgresql
 mkdir -p "$sock" && chown postgres "$sock"
 if ! "$bin/pg_isready" -q -h localhost -p "$port"; then
-  if [ ! -s "$data/PG_VERSION" ]; then
-    mkdir -p "$data" && chown postgres "$data"
-    runuser -u postgres -- "$bin/initdb" -D "$data" -A peer --auth-host=scram-sha-256 >/dev/null
-  fi
-  rm -f "$data/postmaster.pid"   # 応答しないサーバーの古い PID ファイル
-  runuser -u postgres -- "$bin/pg_ctl" -D "$data" -l "$data/server.log" -o "-p $port -k $sock" -w start >/dev/null
+  rm -f "$data/postmaster.pid" "$sock/.s.PGSQL.$port.lock"   # 応答しないサーバーの古い PID・ロックファイル
+  for try in 1 2; do
+    if [ ! -s "$data/PG_VERSION" ]; then
+      mkdir -p "$data" && chown postgres "$data"
+      runuser -u postgres -- "$bin/initdb" -D "$data" -A peer --auth-host=scram-sha-256 >/dev/null
+    fi
+    runuser -u postgres -- "$bin/pg_ctl" -D "$data" -l "$data/server.log" -o "-p $port -k $sock" -w start >/dev/null && break
+    tail -n 20 "$data/server.log" >&2
+    [ "$try" = 1 ] || exit 1
+    rm -rf "$data"   # 前のマシンから壊れて残ったデータは作り直す
+  done
 fi
 sql() { PGOPTIONS="-c client_min_messages=warning" runuser -u postgres -- psql -h "$sock" -p "$port" -X -q -v ON_ERROR_STOP=1 "$@"; }
 
