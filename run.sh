@@ -20,6 +20,6 @@ fi
 export MONO_IOMAP=all
 case "${1:-}" in
   test) dotnet test ZenvaVex.slnx -e HOME="$(mktemp -d)" ;;   # テストのレジストリは使い捨ての HOME に置く
-  start) shift; dotnet build 002_ZenvaVex/src -v q -nologo -clp:ErrorsOnly; exec mono 002_ZenvaVex/src/bin/Debug/net48/ZenvaVex.exe "$@" ;;
+  start) shift; dotnet build src/ZenvaVex -v q -nologo -clp:ErrorsOnly; exec mono src/ZenvaVex/bin/Debug/net48/ZenvaVex.exe "$@" ;;
   *) echo "usage: bash run.sh test | start [usr/pw@db]" >&2; exit 2 ;;
 esac
