@@ -27,7 +27,7 @@ Public Class conOracle
     Private m_objTra As OracleTransaction   '   トランザクション
     Private m_strUID As String              '   接続UID
 
-#Region "Enum gudt_enmScope"
+#Region "Enum g_enmScope"
 
     '   テーブル・フィールド取得時の検索スコープ列挙体
     Public Enum g_enmScope
@@ -226,10 +226,8 @@ Public Class conOracle
 
             '   エラー処理開始
             Try
-                Dim intAffect As Integer
-
                 '   コマンド実行
-                intAffect = m_objCmd.ExecuteNonQuery()
+                m_objCmd.ExecuteNonQuery()
 
                 '   結果フラグ設定
                 gfnc_blnExecute = True
@@ -277,8 +275,6 @@ Public Class conOracle
                         ByVal strSQL As String _
     ) As Boolean
 
-        Dim intAffect As Integer
-
         '   フラグ初期化
         gfnc_blnTransaction = False
 
@@ -316,7 +312,7 @@ Public Class conOracle
 
                             '   エラー処理開始
                             Try
-                                intAffect = objCmd.ExecuteNonQuery
+                                objCmd.ExecuteNonQuery()
 
                                 '   コミット
                                 objTra.Commit()
@@ -368,7 +364,7 @@ Public Class conOracle
                     ByVal ex As Exception _
     )
         If m_blnShowError Then
-            MsgBox(ex.Message.ToString, _
+            MsgBox(ex.Message, _
             MsgBoxStyle.Critical, _
             mcst_strMessageTitle)
         End If
@@ -483,7 +479,7 @@ Public Class conOracle
         '   検索スコープによる分岐
         Select Case intScope
             '   ユーザーテーブル検索
-            Case 0
+            Case g_enmScope.USER
                 If blnShowView Then
                     ' Prefix the current user so USER results have the same OWNER.NAME form as the
                     ' other scopes; UID "usr" and table EMP give "USR.EMP". Quotes are doubled to
@@ -506,7 +502,7 @@ Public Class conOracle
                     End If
                     strSQL &= "ORDER BY TABLE_NAME"
                 End If
-            Case 1
+            Case g_enmScope.ALL
                 If blnShowView Then
                     strSQL &= "SELECT   OWNER || '.' || OBJECT_NAME" & vbCrLf
                     strSQL &= "FROM     ALL_OBJECTS" & vbCrLf
@@ -523,7 +519,7 @@ Public Class conOracle
                     End If
                     strSQL &= "ORDER BY OWNER, TABLE_NAME"
                 End If
-            Case 2
+            Case g_enmScope.DBA
                 If blnShowView Then
                     strSQL &= "SELECT   OWNER || '.' || OBJECT_NAME" & vbCrLf
                     strSQL &= "FROM     DBA_OBJECTS" & vbCrLf
@@ -602,15 +598,15 @@ Public Class conOracle
         strSQL &= "SELECT   COLUMN_NAME" & vbCrLf
         Select Case intScope
             '   ユーザーテーブル検索
-            Case 0
+            Case g_enmScope.USER
                 strSQL &= "FROM     USER_TAB_COLUMNS" & vbCrLf
                 ' Matched exactly, since the name is not upper-cased.
                 strSQL &= "WHERE    TABLE_NAME = '" & strTable(1).Replace("'", "''") & "'" & vbCrLf
-            Case 1
+            Case g_enmScope.ALL
                 strSQL &= "FROM     ALL_TAB_COLUMNS" & vbCrLf
                 strSQL &= "WHERE    OWNER = '" & strTable(0).Replace("'", "''") & "'" & vbCrLf
                 strSQL &= " AND     TABLE_NAME = '" & strTable(1).Replace("'", "''") & "'" & vbCrLf
-            Case 2
+            Case g_enmScope.DBA
                 strSQL &= "FROM     DBA_TAB_COLUMNS" & vbCrLf
                 strSQL &= "WHERE    OWNER = '" & strTable(0).Replace("'", "''") & "'" & vbCrLf
                 strSQL &= " AND     TABLE_NAME = '" & strTable(1).Replace("'", "''") & "'" & vbCrLf
