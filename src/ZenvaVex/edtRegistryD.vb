@@ -68,7 +68,7 @@ Public Class edtRegistryD
                     ByVal blnShowError As Boolean _
     )
         If blnShowError Then
-            MsgBox(ex.Message.ToString, _
+            MsgBox(ex.Message, _
             MsgBoxStyle.Critical, _
             mcst_strMessageTitle)
         End If

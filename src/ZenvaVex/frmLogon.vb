@@ -16,8 +16,8 @@ Public Class frmLogon
 
     '経緯　　日付　　　方法
     'Ver－0.1 2005/02/16 create
-    Private Sub cmdLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogon.Click
-        If Me.msub_chkConnectString("") = True Then
+    Private Sub cmdLogon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogon.Click
+        If Me.mfnc_chkConnectString("") = True Then
             frmSql.Show()
             Me.Close()
         End If
@@ -39,7 +39,7 @@ Public Class frmLogon
 
     '経緯　　日付　　　方法
     'Ver－0.1 2005/02/16 create
-    Private Function msub_chkConnectString( _
+    Private Function mfnc_chkConnectString( _
                           Optional ByVal strParCON As String = "") As Boolean
         Dim blnRsts As Boolean                          'RETURN VALUE
         blnRsts = False                                 '初期化
@@ -71,7 +71,7 @@ Public Class frmLogon
         Else
             ' An "@" in the text overrides txtDBN; "SCOTT/TIGER@ORCL" gives "SCOTT/TIGER" and
             ' database "ORCL", and anything after a second "@" is dropped.
-            strWK = strCON.Split(CChar("@"))
+            strWK = strCON.Split("@"c)
             strCON = strWK(0)
             g_strDBN = strWK(1)
         End If
@@ -90,7 +90,7 @@ Public Class frmLogon
         Else
             ' A "/" in the text overrides txtPWD; "SCOTT/TIGER" gives user "SCOTT" and password
             ' "TIGER".
-            strWK = strCON.Split(CChar("/"))
+            strWK = strCON.Split("/"c)
             g_strUID = strWK(0)
             g_strPWD = strWK(1)
         End If
@@ -183,9 +183,7 @@ Public Class frmLogon
             ' skipped.
             g_strCON = Command()
             If g_strCON.Trim.Length > 0 Then
-                Dim blnExecute As Boolean
-                blnExecute = msub_chkConnectString(g_strCON)
-                If blnExecute Then
+                If mfnc_chkConnectString(g_strCON) Then
                     Me.Hide()
                     frmSql.Show()
 
